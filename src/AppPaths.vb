@@ -23,7 +23,8 @@ Module AppPaths
     ''' ladate is filled by GettingDate, auth holds the first line of the licence file, and lacle
     ''' receives auth only when controle finds the licence active.
     ''' </summary>
-    Public ladate, auth, lang, lacle As String
+    Public ladate, lang, lacle As String
+    Public auth As String = ""
     Public nbrefiches As Long
     Public letype As String
     Public nbrecat, compteur As Integer
@@ -391,49 +392,6 @@ Module AppPaths
                 Dr.Close()
                 Dr = Nothing
 
-                'affichage du bulletin périodique
-                'query
-                query = "SELECT message FROM messages WHERE logiciel = 'V9'"
-
-                Dim Cmd1 As MySql.Data.MySqlClient.MySqlCommand
-                'Créer un DataReader 
-                Cmd1 = New MySqlCommand(query, conn)
-                Dim Dr1 As MySql.Data.MySqlClient.MySqlDataReader
-                Dr1 = Cmd1.ExecuteReader
-                If Dr1.HasRows Then
-                    While Dr1.Read
-                        ' A message containing "BUG" turns the service status link red; the label
-                        ' keeps the text of the last row read.
-                        If InStr(Dr1.GetString(0).ToString(), "BUG") <> 0 Then Form1.lblticket.LinkColor = Color.Red
-                        Form1.lblticket.Text = "Etat du service: " & Format(Now, "dd/MM/yyyy") & " " & Dr1.GetString(0).ToString()
-                    End While
-                End If
-
-                Dr1.Close()
-                Dr1 = Nothing
-
-
-                'affichage du bulletin périodique
-                'query
-                query = "SELECT message FROM messages WHERE logiciel = 'ZENBENO'"
-
-                Dim Cmd2 As MySql.Data.MySqlClient.MySqlCommand
-                'Créer un DataReader 
-                Cmd2 = New MySqlCommand(query, conn)
-                Dim Dr2 As MySql.Data.MySqlClient.MySqlDataReader
-                Dr2 = Cmd2.ExecuteReader
-                If Dr2.HasRows Then
-                    While Dr2.Read
-
-                        ' Shows the current notice with today's local date; as above, only the
-                        ' last row stays visible.
-                        Form1.lbl_avert.Text = Format(Now, "dd/MM/yyyy") & " " & Dr2.GetString(0).ToString()
-                    End While
-                End If
-
-                Dr2.Close()
-                Dr2 = Nothing
-
                 'update auth
                 Dim sqlquery20 As String = ""
                 ' The two statements differ only in the bit column, '64' or '32' from the OS; both
@@ -463,6 +421,50 @@ Module AppPaths
                 licence = False
                 Form1.Text = "ZENBENO " & My.Application.Info.Version.ToString & " Licence non activée " & ladate
             End If
+            ConnectDatabase()
+            'affichage du bulletin périodique
+            'query
+            query = "SELECT message FROM messages WHERE logiciel = 'V9'"
+
+            Dim Cmd1 As MySql.Data.MySqlClient.MySqlCommand
+            'Créer un DataReader 
+            Cmd1 = New MySqlCommand(query, conn)
+            Dim Dr1 As MySql.Data.MySqlClient.MySqlDataReader
+            Dr1 = Cmd1.ExecuteReader
+            If Dr1.HasRows Then
+                While Dr1.Read
+                    ' A message containing "BUG" turns the service status link red; the label
+                    ' keeps the text of the last row read.
+                    If InStr(Dr1.GetString(0).ToString(), "BUG") <> 0 Then Form1.lblticket.LinkColor = Color.Red
+                    Form1.lblticket.Text = "Etat du service: " & Format(Now, "dd/MM/yyyy") & " " & Dr1.GetString(0).ToString()
+                End While
+            End If
+
+            Dr1.Close()
+            Dr1 = Nothing
+
+
+            'affichage du bulletin périodique
+            'query
+            query = "SELECT message FROM messages WHERE logiciel = 'ZENBENO'"
+
+            Dim Cmd2 As MySql.Data.MySqlClient.MySqlCommand
+            'Créer un DataReader 
+            Cmd2 = New MySqlCommand(query, conn)
+            Dim Dr2 As MySql.Data.MySqlClient.MySqlDataReader
+            Dr2 = Cmd2.ExecuteReader
+            If Dr2.HasRows Then
+                While Dr2.Read
+
+                    ' Shows the current notice with today's local date; as above, only the
+                    ' last row stays visible.
+                    Form1.lbl_avert.Text = Format(Now, "dd/MM/yyyy") & " " & Dr2.GetString(0).ToString()
+                End While
+            End If
+
+            Dr2.Close()
+            Dr2 = Nothing
+            DisconnectDatabase()
         Catch ex As System.Exception
             licence = False
             ' Error number 5 gets a connectivity message for the user; every other error is sent

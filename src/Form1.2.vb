@@ -16,12 +16,6 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' lapage holds the last results URL built by pagesuivante, and filtre is extra query text
-    ''' appended to the directory-site search URLs.
-    ''' </summary>
-    Dim filtre As String
-
-    ''' <summary>
     ''' Runs only while sousrublist is empty, so the sub-category list is captured once, from the
     ''' first results page that shows the filter checkboxes.
     ''' </summary>
@@ -490,6 +484,7 @@ Partial Public Class Form1
                         lapage = "https://www.pagesjaunes.fr/annuaire/chercherlespros?quoiqui=" & SupprimerAccents(Me.sousrublist.CheckedItems.Item(0).Text.ToString) & "&ou=" & deptencourstxt & "&idOu=" & code & "&proximite=" & Me.chkprox.CheckState & "&quoiQuiInterprete=" & SupprimerAccents(Me.sousrublist.CheckedItems.Item(0).Text.ToString) & "&page=" & Trim(i.ToString) & "&carte=0"
                         If AppPaths.loquace Then Console.WriteLine("pagesuivante rub " & lapage & vbCrLf)
                     End If
+                    Browser.Navigate(lapage)
                 End If
             Else
                 Dim i As Integer = pagencours + 1

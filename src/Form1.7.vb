@@ -55,7 +55,7 @@ Partial Public Class Form1
 
                     If (elem_url.GetAttribute("tagname") = "H3") Then
                         nom = elem_url.InnerText
-                        nom = Replace(nom, Chr$(13), "")
+                        nom = Replace(nom, Chr(13), "")
                         nom = Replace(nom, "  ", "")
                         nom = Trim(nom)
                         If loquace = True Then
@@ -197,14 +197,14 @@ Partial Public Class Form1
                     If Val(cdv) > 999 Then
 
                         If InStr(mail, "@") Then
-                            sw_total.WriteLine(nom & Chr$(9) & adr & Chr$(9) & cdv & Chr$(9) & adr3 & Chr$(9) & tel1 & Chr$(9) & fax & Chr$(9) & tel2 & Chr$(9) & mail & Chr$(9) & url & Chr$(9) & dernier & Chr$(9) & comment & Chr$(9))
+                            sw_total.WriteLine(nom & Chr(9) & adr & Chr(9) & cdv & Chr(9) & adr3 & Chr(9) & tel1 & Chr(9) & fax & Chr(9) & tel2 & Chr(9) & mail & Chr(9) & url & Chr(9) & dernier & Chr(9) & comment & Chr(9))
 
                             sw_totalcsv.WriteLine(nom & ";" & adr & ";" & cdv & ";" & adr3 & ";" & tel1 & ";" & fax & ";" & tel2 & ";" & mail & ";" & url & ";" & dernier & ";" & comment & ";")
                             sw_total.Close()
                             sw_totalcsv.Close()
                         Else
 
-                            sw_total.WriteLine(nom & Chr$(9) & adr & Chr$(9) & cdv & Chr$(9) & adr3 & Chr$(9) & tel1 & Chr$(9) & fax & Chr$(9) & tel2 & Chr$(9) & mail & Chr$(9) & url & Chr$(9) & dernier & Chr$(9) & comment & Chr$(9))
+                            sw_total.WriteLine(nom & Chr(9) & adr & Chr(9) & cdv & Chr(9) & adr3 & Chr(9) & tel1 & Chr(9) & fax & Chr(9) & tel2 & Chr(9) & mail & Chr(9) & url & Chr(9) & dernier & Chr(9) & comment & Chr(9))
 
                             sw_totalcsv.WriteLine(nom & ";" & adr & ";" & cdv & ";" & adr3 & ";" & tel1 & ";" & fax & ";" & tel2 & ";" & mail & ";" & url & ";" & dernier & ";" & comment & ";")
                             sw_total.Close()
@@ -290,7 +290,7 @@ Partial Public Class Form1
             ligne = Reader.ReadLine()
             While ligne IsNot Nothing
 
-                Writer.WriteLine(Replace(ligne, Chr$(9), ";"))
+                Writer.WriteLine(Replace(ligne, Chr(9), ";"))
                 ligne = Reader.ReadLine()
 
             End While
@@ -483,7 +483,7 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub chkemails_CheckedChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub chkemails_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles chkemails.CheckedChanged
         SaveSetting("ZENBENO", "Options", "emails", chkemails.Checked)
 
     End Sub
@@ -528,7 +528,7 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub btnraz_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnraz.Click
+    Private Sub btnraz_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ResetButton.Click
         razvar()
 
     End Sub
@@ -635,6 +635,7 @@ Partial Public Class Form1
             mode_rub = True
 
             sousrublist.Enabled = True
+            sousrublist.Visible = True
             RubricButton.Visible = False
             chkmodrub.Checked = mode_rub
             Label5.Text = "mode rubriques"
@@ -670,6 +671,7 @@ Partial Public Class Form1
             mode_rub = False
 
             sousrublist.Enabled = True
+            sousrublist.Visible = False
             RubricButton.Visible = True
             chkmodrub.Checked = mode_rub
 
@@ -716,14 +718,14 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub SupprimerCaptureToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub SupprimerCaptureToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SupprimerCaptureToolStripMenuItem.Click
 
         Dim sw_totalcsv As New StreamWriter(mesdocs & "\collecte.txt", False, Encoding.GetEncoding(1252))
         Dim sw_commute As New StreamWriter(mesdocs & "\collecte.csv", False, Encoding.GetEncoding(1252))
 
 
 
-        sw_totalcsv.WriteLine("Nom" & Chr$(9) & "adresse" & Chr$(9) & "cp" & Chr$(9) & "ville" & Chr$(9) & "tel" & Chr$(9) & "fax" & Chr$(9) & "mobile" & Chr$(9) & "mail" & Chr$(9) & "siteweb" & Chr$(9) & "activ" & Chr$(9) & "comment" & Chr$(9))
+        sw_totalcsv.WriteLine("Nom" & Chr(9) & "adresse" & Chr(9) & "cp" & Chr(9) & "ville" & Chr(9) & "tel" & Chr(9) & "fax" & Chr(9) & "mobile" & Chr(9) & "mail" & Chr(9) & "siteweb" & Chr(9) & "activ" & Chr(9) & "comment" & Chr(9))
         sw_commute.WriteLine("Nom" & ";" & "adresse" & ";" & "cp" & ";" & "ville" & ";" & "tel" & ";" & "fax" & ";" & "mobile" & ";" & "mail" & ";" & "siteweb" & ";" & "activ" & ";" & "comment" & ";")
 
 

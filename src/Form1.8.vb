@@ -12,7 +12,7 @@ Partial Public Class Form1
     ''' accented French text stays single-byte; the tab file and the semicolon CSV keep the same
     ''' eleven columns in the same order.
     ''' </summary>
-    Private Sub boutsuppr_dern_Click(sender As Object, e As EventArgs)
+    Private Sub boutsuppr_dern_Click(sender As Object, e As EventArgs) Handles boutsuppr_dern.Click
         Dim MonFichier As New StreamWriter((mesdocs & "\collecte.txt"), False, System.Text.Encoding.GetEncoding(1252))
         Dim MonFichiercsv As New StreamWriter((mesdocs & "\collecte.csv"), False, System.Text.Encoding.GetEncoding(1252))
         MonFichier.WriteLine("Nom" & ControlChars.Tab & "adresse" & ControlChars.Tab & "cp" & ControlChars.Tab & "ville" & ControlChars.Tab & "tel" & ControlChars.Tab & "fax" & ControlChars.Tab & "mobile" & ControlChars.Tab & "mail" & ControlChars.Tab & "siteweb" & ControlChars.Tab & "activ" & ControlChars.Tab & "comment" & ControlChars.Tab)
@@ -49,7 +49,7 @@ Partial Public Class Form1
         Timer1.Enabled = False
 
     End Sub
-    Private Sub lblticket_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub lblticket_Click(sender As System.Object, e As System.EventArgs) Handles lblticket.Click
         Dim site = "https://www.editeur.example/nos-solutions-pages-jaunes.php"
         Process.Start(site)
     End Sub
@@ -70,13 +70,14 @@ Partial Public Class Form1
 
 
     ''' <summary>
-    ''' Undoing e.Item.Checked raises ItemChecked again, but the count has then dropped back to one,
-    ''' so the message is not repeated.
+    ''' In rubric mode only one department may be checked. Undoing e.Item.Checked raises
+    ''' ItemChecked again, but the count has then dropped back to one, so the message is not
+    ''' repeated.
     ''' </summary>
     Private Sub lvdept_ItemChecked(ByVal sender As Object, _
 ByVal e As ItemCheckedEventArgs) Handles lvdept.ItemChecked
 
-        If lvdept.CheckedItems.Count > 1 Then
+        If mode_rub And lvdept.CheckedItems.Count > 1 Then
             MsgBox("un seul département à la fois en mode rubriques...mise à jour en cours pour les enchaînements de départements")
             e.Item.Checked = False
         End If
@@ -130,14 +131,14 @@ ByVal e As ItemCheckedEventArgs) Handles lvdept.ItemChecked
             End If
         Next
     End Sub
-    Private Sub EffacerCookiesToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub EffacerCookiesToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EffacerCookiesToolStripMenuItem.Click
         DeleteCookies()
     End Sub
 
     ''' <summary>
     ''' Shows the OS name and version, with the bitness taken from Is64BitOperatingSystem.
     ''' </summary>
-    Private Sub SystèmeToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub SystèmeToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SystèmeToolStripMenuItem.Click
         If System.Environment.Is64BitOperatingSystem = True Then
             MsgBox(My.Computer.Info.OSFullName.ToString & " / " & My.Computer.Info.OSVersion.ToString & " / 64bits")
         Else
@@ -145,22 +146,22 @@ ByVal e As ItemCheckedEventArgs) Handles lvdept.ItemChecked
         End If
     End Sub
 
-    Private Sub ConseilsDutilisationToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub ConseilsDutilisationToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ConseilsDutilisationToolStripMenuItem.Click
         Browser.Visible = False
     End Sub
 
     ''' <summary>
     ''' Only shows the browser again; the menu items and btnconseils hide it.
     ''' </summary>
-    Private Sub Button1_Click(sender As Object, e As EventArgs)
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Browser.Visible = True
     End Sub
 
-    Private Sub btnconseils_Click(sender As Object, e As EventArgs)
+    Private Sub btnconseils_Click(sender As Object, e As EventArgs) Handles btnconseils.Click
         Browser.Visible = False
     End Sub
 
-    Private Sub ConseilsToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub ConseilsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ConseilsToolStripMenuItem.Click
         Browser.Visible = False
     End Sub
 
@@ -310,12 +311,16 @@ ByVal e As ItemCheckedEventArgs) Handles lvdept.ItemChecked
             spanencours = 0
 
             ' Outside sector mode, the finished department is unchecked and trouver starts the
-            ' next checked one; with deptencours at 3, item index 2 is unchecked.
+            ' next checked one, which becomes current; with deptencours at 3, item index 2 is
+            ' unchecked. When none is left, the run ends below.
             If deptencours > 0 And lvdept.CheckedItems.Count > 0 And mode_rub = False Then
                 lvdept.Items(deptencours - 1).Checked = False
-                btnrech.Text = "LANCER"
-                trouver()
-                Exit Sub
+                If lvdept.CheckedItems.Count > 0 Then
+                    deptencours = lvdept.CheckedItems(0).Index + 1 : deptencourstxt = lvdept.CheckedItems(0).Text
+                    btnrech.Text = "LANCER"
+                    trouver()
+                    Exit Sub
+                End If
             End If
 
             ' A sector that gave no results passes to the next sector while departments remain
@@ -368,7 +373,7 @@ ByVal e As ItemCheckedEventArgs) Handles lvdept.ItemChecked
     ''' SaveSetting stores the value in the per-user VB settings under ZENBENO/Options, so it
     ''' survives a restart.
     ''' </summary>
-    Private Sub NumDelai_ValueChanged(sender As Object, e As EventArgs)
+    Private Sub NumDelai_ValueChanged(sender As Object, e As EventArgs) Handles NumDelai.ValueChanged
         delai_entre_pages = Convert.ToInt32(NumDelai.Value)
         SaveSetting("ZENBENO", "Options", "delai_entre_pages", NumDelai.Value)
     End Sub

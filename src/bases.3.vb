@@ -130,7 +130,7 @@ Partial Public Class bases
     ''' DoEvents lets queued window messages run so the flag is seen by a crawl loop that is still
     ''' going.
     ''' </summary>
-    Private Sub btnarret_Click(sender As Object, e As EventArgs)
+    Private Sub btnarret_Click(sender As Object, e As EventArgs) Handles btnarreter.Click
         arret = True
         Application.DoEvents()
     End Sub
@@ -344,12 +344,12 @@ Partial Public Class bases
     End Sub
 
     ''' <summary>
-    ''' Searches the map for column 1 of the current row, then column 3, then "France", with spaces
+    ''' Searches the map for the address of the current row, then its town, then "France", with spaces
     ''' turned into plus signs. For example, "12 rue X" and "Paris" give "q=12+rue+X+Paris+France".
     ''' </summary>
     Private Sub GoogleMapsToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles GoogleMapsToolStripMenuItem1.Click
-        Dim ad = ContactGrid.Rows(ContactGrid.CurrentCellAddress.Y).Cells(1).Value.ToString
-        Dim recherche = ad & " " & ContactGrid.Rows(ContactGrid.CurrentCellAddress.Y).Cells(3).Value.ToString & " France"
+        Dim ad = ContactGrid.Rows(ContactGrid.CurrentCellAddress.Y).Cells(2).Value.ToString
+        Dim recherche = ad & " " & ContactGrid.Rows(ContactGrid.CurrentCellAddress.Y).Cells(4).Value.ToString & " France"
         Dim num = Regex.Match(ad, "[0-9]{1,4}").ToString
         ad = Trim(Replace(ad, num, ""))
         ad = Replace(ad, ",", " ")

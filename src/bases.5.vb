@@ -13,9 +13,9 @@ Partial Public Class bases
         Dim lig As Integer
         Dim istx As Boolean
 
-        ' Stops at RowCount - 2 to skip the last grid row, the new-row placeholder. The loop exits
-        ' at the first ticked row, so nfich is only ever 0 or 1.
-        For n = 0 To ContactGrid.RowCount - 2
+        ' The grid has no new-row placeholder (AllowUserToAddRows is False), so the last row is
+        ' tested too. The loop exits at the first ticked row, so nfich is only ever 0 or 1.
+        For n = 0 To ContactGrid.RowCount - 1
             If ContactGrid.Rows(n).Cells(0).Value.ToString = "True" Then
                 nfich += 1
                 Exit For
@@ -176,7 +176,8 @@ Partial Public Class bases
 
                 ' Stops at the placeholder row, which the grid does not allow to be removed.
                 If row.IsNewRow Then Exit For
-                ContactGrid.Rows.Remove(row)
+                ' The row is removed from the bound table, which the grid follows on .NET and Mono alike.
+                CType(row.DataBoundItem, DataRowView).Delete()
 
             Next
             ' Shows the current position and the new total. If there is no current row, the
@@ -202,7 +203,7 @@ Partial Public Class bases
         Select Case cmbchoice.Text
             Case "commencant par"
 
-                For n = 0 To ContactGrid.RowCount - 2
+                For n = 0 To ContactGrid.RowCount - 1
                     ' The column is taken by cmbchamps.SelectedIndex, so the list order must match
                     ' the grid column order. InStr returns a 1-based position, so 1 means the cell
                     ' starts with the text. For example, "Paris" searched for "Pa" gives 1 and is
@@ -213,7 +214,7 @@ Partial Public Class bases
                 Next
 
             Case "contenant"
-                For n = 0 To ContactGrid.RowCount - 2
+                For n = 0 To ContactGrid.RowCount - 1
                     ' Any position above 0 ticks the row. For example, "Lyon Pa" searched for "Pa"
                     ' gives 6, so it is ticked here but not by "commencant par".
                     If InStr(ContactGrid.Rows(n).Cells(cmbchamps.SelectedIndex).Value.ToString, Txtcontenu.Text) > 0 Then
@@ -232,7 +233,7 @@ Partial Public Class bases
         Select Case cmbchoice.Text
             Case "commencant par"
 
-                For n = 0 To ContactGrid.RowCount - 2
+                For n = 0 To ContactGrid.RowCount - 1
                     ' Only rows that are already ticked are tested, so unticked rows stay as they
                     ' are.
                     If ContactGrid.Rows(n).Cells(ncol).Value.ToString = "True" Then
@@ -246,7 +247,7 @@ Partial Public Class bases
                 Next
 
             Case "contenant"
-                For n = 0 To ContactGrid.RowCount - 2
+                For n = 0 To ContactGrid.RowCount - 1
                     If ContactGrid.Rows(n).Cells(ncol).Value.ToString = "True" Then
                         If InStr(ContactGrid.Rows(n).Cells(cmbchamps.Text).Value.ToString, Txtcontenu.Text) > 0 Then
                             ContactGrid.Rows(n).Cells(ncol).Value = False
@@ -411,7 +412,8 @@ s:
             lblcompteur.Text = ContactGrid.Rows.Count.ToString & " fiches"
             'supprimer les éléments sélectionnés
             For Each row As DataGridViewRow In ContactGrid.SelectedRows
-                ContactGrid.Rows.Remove(row)
+                ' The row is removed from the bound table, which the grid follows on .NET and Mono alike.
+                CType(row.DataBoundItem, DataRowView).Delete()
             Next
 
             pointeur = 0
@@ -449,10 +451,10 @@ s:
         Dim dt As DataTable
 
         Try
-            ' Removing rows while a For Each walks the same collection can throw. In that case the
-            ' Catch shows the message and the import stops.
+            ' The rows are walked from a copy, so removing them does not change the collection being
+            ' walked.
             If ContactGrid.Rows.Count > 0 Then
-                For Each row As DataGridViewRow In ContactGrid.Rows
+                For Each row As DataGridViewRow In ContactGrid.Rows.Cast(Of DataGridViewRow)().ToList()
                     ContactGrid.Rows.Remove(row)
                 Next          'vider le datagrid
             End If
@@ -467,8 +469,8 @@ s:
             ' Splits the chosen path at the last backslash. For example, "C:\data\liste.csv" gives
             ' chemin "C:\data" and fich "liste.csv". The ODBC text driver treats the folder as the
             ' database and the file as a table.
-            chemin = Mid(fd.FileName, 1, InStrRev(fd.FileName, "\") - 1)            'extraire le nom du fichier
-            fich = Mid(fd.FileName, InStrRev(fd.FileName, "\") + 1)
+            chemin = Mid(fd.FileName, 1, InStrRev(fd.FileName, IO.Path.DirectorySeparatorChar) - 1)            'extraire le nom du fichier
+            fich = Mid(fd.FileName, InStrRev(fd.FileName, IO.Path.DirectorySeparatorChar) + 1)
 
             'créer le schema.ini
             Dim fichier As System.IO.StreamWriter
@@ -562,7 +564,8 @@ s:
 
             For Each row As DataGridViewRow In ContactGrid.SelectedRows            'supprimer les coches
                 If row.IsNewRow Then Exit For
-                ContactGrid.Rows.Remove(row)
+                ' The row is removed from the bound table, which the grid follows on .NET and Mono alike.
+                CType(row.DataBoundItem, DataRowView).Delete()
             Next
             lblcompteur.Text = ContactGrid.CurrentRow.Index + 1 & "/" & ContactGrid.Rows.Count
         Catch ex As Exception
