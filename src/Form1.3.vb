@@ -215,6 +215,8 @@ Partial Public Class Form1
                     End If
                 Else
                     cas = 21
+                    ' A rubric run starts here, without the LANCER step that clears the end flag.
+                    AppPaths.msgfin_affiche = False
                     demarrage = True
                     cas = 22
                     Browser.Visible = True
