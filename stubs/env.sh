@@ -12,4 +12,6 @@ export PATH="$here_env/bin:$PATH"
 # Le moteur de navigateur stand-in (mono-webkit.dll et HtmlAgilityPack.dll) est chargé par Mono depuis ce dossier.
 export MONO_PATH="$here_env/mono-webkit/bin${MONO_PATH:+:$MONO_PATH}"
 # Process.Start(url) : stand-in du shell Windows (stubs/shell), construit par services.sh.
-[ -f "$here_env/shell/libouvrir_url.so" ] && export LD_PRELOAD="$here_env/shell/libouvrir_url.so${LD_PRELOAD:+:$LD_PRELOAD}"
+if [ -f "$here_env/shell/libouvrir_url.so" ]; then
+  export LD_PRELOAD="$here_env/shell/libouvrir_url.so${LD_PRELOAD:+:$LD_PRELOAD}"
+fi
