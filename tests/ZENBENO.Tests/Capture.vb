@@ -11,6 +11,11 @@ Module Capture
         Return Lire(Donnees("collecte.txt"))
     End Function
 
+    ''' <summary>Nombre de fiches de collecte.txt : une ligne par activité, un ident par fiche.</summary>
+    Private Function Fiches() As Integer
+        Return Capture().Skip(1).Select(Function(l) l.Split(vbTab(0))(11)).Distinct().Count()
+    End Function
+
     ''' <summary>Attend la fin de la capture (message puis table des captures) et referme la table.</summary>
     Private Sub AttendreTable(message As String)
         Attendre(Function() Dialogues.Vu(message) AndAlso Global.ZENBENO.My.MyProject.Forms.bases.Visible, 180, "table des captures après la capture")
@@ -66,8 +71,7 @@ Module Capture
         Egal("Plomberie Bordelaise|14 cours de l'Intendance|33000|Bordeaux|0556441201|0556441299|0612457801|plomberie.bordelaise@example.fr|https://www.pagesjaunes.fr/pros/33100101|Plombiers||33100101|",
              plomberie.Replace(vbTab, "|"), "fiche écrite par collectedata3, e-mail de telsmails")
         Verifier(lignes.Any(Function(l) l.StartsWith("Plomberie Bordelaise" & vbTab) AndAlso l.Contains(vbTab & "Chauffagistes" & vbTab)), "une ligne par activité")
-        Dim fiches = lignes.Skip(1).Select(Function(l) l.Split(vbTab(0))(11)).Distinct().Count()
-        Egal(20, fiches, "20 fiches dans le fichier en version d'essai")
+        Egal(20, Fiches(), "20 fiches dans le fichier en version d'essai")
         Egal(lignes.Length, Lire(Donnees("collecte.csv")).Length, "collecte.csv")
         Egal(String.Join("|", lignes), String.Join("|", Lire(Donnees("sauve.txt"))), "sauve.txt")
         Egal(27L, CLng(Sql("SELECT COUNT(DISTINCT tel) FROM data2 WHERE cp LIKE '33%' AND date = CURDATE()")), "les 27 fiches des 3 pages dans data2")
@@ -105,7 +109,7 @@ Module Capture
                                  End Sub
         arreter.Start()
         AttendreTable("capture Pages Jaunes terminée")
-        Egal(10, Capture().Skip(1).Select(Function(l) l.Split(vbTab(0))(11)).Distinct().Count(), "capture arrêtée après la page 1")
+        Egal(10, Fiches(), "capture arrêtée après la page 1")
         FermerTable()
 
         F.txtrub.Text = "plombiers"
