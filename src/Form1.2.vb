@@ -389,17 +389,13 @@ Partial Public Class Form1
                 pagencours = Trim(Replace(parene(0), "Page", ""))
                 pagestotales = Trim(parene(1))
                 If AppPaths.loquace Then Console.WriteLine(pagencours & "/" & pagestotales & vbCrLf)
-                ' A single-page Yellow Pages result is collected right here with collectedata3,
-                ' and the method returns early after updatevar.
+                ' A single-page Yellow Pages result is collected right here with collectedata3.
                 If pagestotales = 1 Then
                     Console.WriteLine("une page")
                     collectedata3()
                     suiv = False
                     boxsuiv.Checked = False
-                    updatevar()
-                    Exit Sub
-                End If
-                If pagencours = pagestotales Then
+                ElseIf pagencours = pagestotales Then
                     suiv = False
                     boxsuiv.Checked = False
                 Else

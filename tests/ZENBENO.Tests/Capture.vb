@@ -95,6 +95,26 @@ Module Capture
     End Sub
 
     Sub ArretRazRelance()
+        ' Départements d'une seule page : l'arrêt pendant 75002 finit la capture sans chercher 75011.
+        F.txtrub.Text = "restaurants"
+        For Each d In {"75001", "75002", "75011"}
+            Dept(d).Checked = True
+        Next
+        Cliquer(F.btnrech)
+        Cliquer(F.btnrech)
+        Dim vus As New HashSet(Of String)
+        Dim suivre As New Timer With {.Interval = 50}
+        AddHandler suivre.Tick, Sub()
+                                    vus.Add(Champ(F, "deptencourstxt"))
+                                    If vus.Contains("75002") AndAlso F.btnarret.Visible Then Cliquer(F.btnarret)
+                                End Sub
+        suivre.Start()
+        AttendreTable("capture Pages Jaunes terminée")
+        suivre.Stop()
+        Verifier(vus.Contains("75002") AndAlso Not vus.Contains("75011"), "arrêt pendant 75002, 75011 jamais cherché")
+        Egal(0, F.lvdept.CheckedItems.Count, "départements décochés")
+        FermerTable()
+
         F.txtrub.Text = "plombiers"
         Dept("33").Checked = True
         Cliquer(F.btnrech)
