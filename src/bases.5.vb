@@ -466,9 +466,9 @@ s:
 
             If fd.FileName.Length < 5 Then MsgBox("opération abandonnée") : Exit Sub
             Me.Cursor = Cursors.WaitCursor
-            ' Splits the chosen path at the last backslash. For example, "C:\data\liste.csv" gives
-            ' chemin "C:\data" and fich "liste.csv". The ODBC text driver treats the folder as the
-            ' database and the file as a table.
+            ' Splits the chosen path at the last directory separator. For example, "C:\data\liste.csv"
+            ' gives chemin "C:\data" and fich "liste.csv". The ODBC text driver treats the folder as
+            ' the database and the file as a table.
             chemin = Mid(fd.FileName, 1, InStrRev(fd.FileName, IO.Path.DirectorySeparatorChar) - 1)            'extraire le nom du fichier
             fich = Mid(fd.FileName, InStrRev(fd.FileName, IO.Path.DirectorySeparatorChar) + 1)
 
