@@ -72,10 +72,8 @@ Module AppPaths
             Siren_IsValid = False
             Exit Function
         End If
-        ' The value is formatted with at least nine digits, so only numbers with exactly fourteen
-        ' significant digits get past this check; leading zeros in the input are lost through
-        ' CDbl.
-        If Not Len(Format(CDbl(pvValue), "000000000")) = 14 Then
+        ' Only values of exactly fourteen characters get past this check; leading zeros count.
+        If Not Len(pvValue) = 14 Then
             Siren_IsValid = False
             Exit Function
         End If
@@ -268,8 +266,8 @@ Module AppPaths
 
             If cadre.Length > 0 Then
 
-                tel = System.Text.RegularExpressions.Regex.Match(cadre, "/([0-9]{10})/").ToString()
-                site = System.Text.RegularExpressions.Regex.Match(cadre, "/^(https?:\/\/)?([\da-z\.-]+)\.([a-z\.]{2,6})([\/\w \.-]*)*\/?$/").ToString()
+                tel = System.Text.RegularExpressions.Regex.Match(cadre, "([0-9]{10})").ToString()
+                site = System.Text.RegularExpressions.Regex.Match(cadre, "^(https?:\/\/)?([\da-z\.-]+)\.([a-z\.]{2,6})([\/\w \.-]*)*\/?$").ToString()
                 If loquace = True Then Console.WriteLine("tel: " & tel & vbNewLine)
                 If loquace = True Then Console.WriteLine("site: " & site & vbNewLine)
 
@@ -485,6 +483,7 @@ Module AppPaths
     ''' Opens conn only when it is Closed, so calling it while conn is already open just reuses it.
     ''' </summary>
     Public Sub ConnectDatabase()
+        Static reessai As Boolean
 
         Try
             If conn.State = ConnectionState.Closed Then
@@ -499,11 +498,13 @@ Module AppPaths
 
             Select Case Err.Number
                 Case 5
-                    ' On MySQL error 1203 it calls itself again to retry, then logs the attempt;
-                    ' any other error with number 5 shows a maintenance message and End stops the
-                    ' application.
-                    If myerror.ErrorCode = 1203 Or myerror.Number = 1203 Then
+                    ' On MySQL error 1203 it calls itself again once to retry, then logs the attempt;
+                    ' a second 1203 or any other error with number 5 shows a maintenance message and
+                    ' End stops the application.
+                    If (myerror.ErrorCode = 1203 Or myerror.Number = 1203) And Not reessai Then
+                        reessai = True
                         Call ConnectDatabase()
+                        reessai = False
                         error_rapport(Reflection.MethodBase.GetCurrentMethod().Name, ("1203 Err.Number: " & Err.Number & " / ex.ErrorCode : " & myerror.ErrorCode & " / ex.number:" & myerror.Number))
                     Else
                         MessageBox.Show("5: serveur actuellement indisponible (maintenance)" & vbNewLine & myerror.ErrorCode & vbNewLine & "Merci d'essayer ultérieurement", "Erreur accès au serveur", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -540,6 +541,7 @@ Module AppPaths
     ''' it instead of ending the application.
     ''' </summary>
     Public Sub ConnectDatabase2()
+        Static reessai As Boolean
 
         Try
             If conn2.State = ConnectionState.Closed Then
@@ -553,8 +555,10 @@ Module AppPaths
 
             Select Case Err.Number
                 Case 5
-                    If myerror.ErrorCode = 1203 Or myerror.Number = 1203 Then
-                        Call ConnectDatabase()
+                    If (myerror.ErrorCode = 1203 Or myerror.Number = 1203) And Not reessai Then
+                        reessai = True
+                        Call ConnectDatabase2()
+                        reessai = False
                         error_rapport(Reflection.MethodBase.GetCurrentMethod().Name, ("1203 Err.Number: " & Err.Number & " / ex.ErrorCode : " & myerror.ErrorCode & " / ex.number:" & myerror.Number))
                     Else
                         MessageBox.Show("5: serveur actuellement indisponible (maintenance)" & vbNewLine & vbNewLine & "Merci d'essayer ultérieurement", "Erreur accès au serveur", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -627,10 +631,11 @@ Module AppPaths
             Form1.Cursor = System.Windows.Forms.Cursors.Default
             Form1.lblpatience.Text = ""
             DisconnectDatabase()
-            ' Runs even after a failure and expects at least one item; with an empty list,
-            ' Items(0) throws from the Finally block.
-            Form1.sousrublist.Items(0).Checked = False
-            Form1.sousrublist.Items(0).SubItems(1).Text = "1"
+            ' Runs even after a failure; an empty list has no first item to reset.
+            If Form1.sousrublist.Items.Count > 0 Then
+                Form1.sousrublist.Items(0).Checked = False
+                Form1.sousrublist.Items(0).SubItems(1).Text = "1"
+            End If
             suspend = False
         End Try
 

@@ -460,16 +460,16 @@ Partial Public Class Form1
                 Else
                     code = "D0" & deptencourstxt
                 End If
-                ' Free-text mode searches the txtrub text with spaces turned into "+". Category
+                ' Free-text mode searches the txtrub text URL-encoded, spaces as "+". Category
                 ' mode uses the first checked sub-category with its accents removed.
                 If Not AppState.mode_rub Then
                     ' The first page is requested without a page parameter; later pages add the
                     ' interpreted query and the page number.
                     If i = 1 Then
-                        lapage = "https://www.pagesjaunes.fr/annuaire/chercherlespros?quoiqui=" & Replace(Me.txtrub.Text, " ", "+") & "&ou=" & deptencourstxt & "&idOu=" & code & "&proximite=" & Me.chkprox.CheckState & filtre & "&carte=0"
+                        lapage = "https://www.pagesjaunes.fr/annuaire/chercherlespros?quoiqui=" & System.Web.HttpUtility.UrlEncode(Me.txtrub.Text) & "&ou=" & deptencourstxt & "&idOu=" & code & "&proximite=" & Me.chkprox.CheckState & filtre & "&carte=0"
                         Browser.Navigate(lapage)
                     Else
-                        lapage = "https://www.pagesjaunes.fr/annuaire/chercherlespros?quoiqui=" & Replace(Me.txtrub.Text, " ", "+") & "&ou=" & deptencourstxt & "&idOu=" & code & "&proximite=" & Me.chkprox.CheckState & "&quoiQuiInterprete=" & Replace(Me.txtrub.Text, " ", "+") & filtre & "&carte=0&page=" & i.ToString
+                        lapage = "https://www.pagesjaunes.fr/annuaire/chercherlespros?quoiqui=" & System.Web.HttpUtility.UrlEncode(Me.txtrub.Text) & "&ou=" & deptencourstxt & "&idOu=" & code & "&proximite=" & Me.chkprox.CheckState & "&quoiQuiInterprete=" & System.Web.HttpUtility.UrlEncode(Me.txtrub.Text) & filtre & "&carte=0&page=" & i.ToString
                         Browser.Navigate(lapage)
                     End If
                 Else

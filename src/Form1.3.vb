@@ -318,9 +318,9 @@ Partial Public Class Form1
                         ' The two URLs differ only in filtre. The keyword is not passed through
                         ' SupprimerAccents here, unlike the rubric-mode URLs.
                         If filtre.Length > 0 Then
-                            lapage = "https://www.pagesjaunes.fr/annuaire/chercherlespros?quoiqui=" & Replace(Me.txtrub.Text, " ", "+") & "&ou=" & Me.deptencourstxt & "&idOu=" & departIDou & "&proximite=" & CInt(Me.chkprox.CheckState) & "&quoiQuiInterprete=" & Replace(Me.txtrub.Text, " ", "+") & filtre & "&carte=0"
+                            lapage = "https://www.pagesjaunes.fr/annuaire/chercherlespros?quoiqui=" & System.Web.HttpUtility.UrlEncode(Me.txtrub.Text) & "&ou=" & Me.deptencourstxt & "&idOu=" & departIDou & "&proximite=" & CInt(Me.chkprox.CheckState) & "&quoiQuiInterprete=" & System.Web.HttpUtility.UrlEncode(Me.txtrub.Text) & filtre & "&carte=0"
                         Else
-                            lapage = "https://www.pagesjaunes.fr/annuaire/chercherlespros?quoiqui=" & Replace(Me.txtrub.Text, " ", "+") & "&ou=" & Me.deptencourstxt & "&idOu=" & departIDou & "&proximite=" & CInt(Me.chkprox.CheckState) & "&quoiQuiInterprete=" & Replace(Me.txtrub.Text, " ", "+") & "&carte=0"
+                            lapage = "https://www.pagesjaunes.fr/annuaire/chercherlespros?quoiqui=" & System.Web.HttpUtility.UrlEncode(Me.txtrub.Text) & "&ou=" & Me.deptencourstxt & "&idOu=" & departIDou & "&proximite=" & CInt(Me.chkprox.CheckState) & "&quoiQuiInterprete=" & System.Web.HttpUtility.UrlEncode(Me.txtrub.Text) & "&carte=0"
                         End If
 
                         If AppPaths.loquace Then Console.WriteLine("lapage " & lapage)
@@ -359,7 +359,7 @@ Partial Public Class Form1
                         ' Example: keyword "plombier" with department "13" gives "plombier 13".
                         Browser.Document.GetElementById("pj_search_monochamp").SetAttribute("value", txtrub.Text & " " & Me.deptencourstxt)
                     Else
-                        Browser.Document.GetElementById("pj_search_monochamp").SetAttribute("placeholder ", "")
+                        Browser.Document.GetElementById("pj_search_monochamp").SetAttribute("placeholder", "")
                         Browser.Document.GetElementById("pj_search_monochamp").SetAttribute("value", "")
                     End If
 
@@ -514,11 +514,11 @@ Partial Public Class Form1
                 ' built without filtre.
                 If lvdept.CheckedItems.Count = 0 Then
                     arret = True
-                    lapage = "https://www.pagesjaunes.fr/annuaire/chercherlespros?quoiqui=" & Replace(Me.txtrub.Text, " ", "+") & "&ou=" & Me.deptencourstxt & "&idOu=" & deptIDou & "&proximite=" & CInt(Me.chkprox.CheckState) & "&quoiQuiInterprete=" & Replace(Me.txtrub.Text, " ", "+") & "&carte=0"
+                    lapage = "https://www.pagesjaunes.fr/annuaire/chercherlespros?quoiqui=" & System.Web.HttpUtility.UrlEncode(Me.txtrub.Text) & "&ou=" & Me.deptencourstxt & "&idOu=" & deptIDou & "&proximite=" & CInt(Me.chkprox.CheckState) & "&quoiQuiInterprete=" & System.Web.HttpUtility.UrlEncode(Me.txtrub.Text) & "&carte=0"
 
 
                 Else
-                    lapage = "https://www.pagesjaunes.fr/annuaire/chercherlespros?quoiqui=" & Replace(Me.txtrub.Text, " ", "+") & "&ou=" & Me.deptencourstxt & "&idOu=" & deptIDou & "&proximite=" & CInt(Me.chkprox.CheckState) & "&quoiQuiInterprete=" & Replace(Me.txtrub.Text, " ", "+") & filtre & "&carte=0"
+                    lapage = "https://www.pagesjaunes.fr/annuaire/chercherlespros?quoiqui=" & System.Web.HttpUtility.UrlEncode(Me.txtrub.Text) & "&ou=" & Me.deptencourstxt & "&idOu=" & deptIDou & "&proximite=" & CInt(Me.chkprox.CheckState) & "&quoiQuiInterprete=" & System.Web.HttpUtility.UrlEncode(Me.txtrub.Text) & filtre & "&carte=0"
 
                 End If
                 If AppPaths.loquace Then Console.WriteLine("trouver2 " & lapage & ControlChars.CrLf)

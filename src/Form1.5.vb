@@ -154,7 +154,7 @@ Partial Public Class Form1
                     End If
 
                 Next
-                If (Not IsNothing(tmptel) Or InStr(tmptel, "bloctel") = 0) And chkemails.Checked Then ' récupere le mail
+                If (tmptel.Length > 0 And InStr(tmptel, "bloctel") = 0) And chkemails.Checked Then ' récupere le mail
                     recherche = "SELECT email FROM telsmails WHERE tel LIKE @tel AND LENGTH(email) > 5"
                     ConnectDatabase()
                     Dim cmd2 As MySqlCommand = New MySqlCommand(recherche, conn)
@@ -163,7 +163,7 @@ Partial Public Class Form1
                     reader = cmd2.ExecuteReader()
                     If reader.HasRows = True Then
                         While reader.Read()
-                            If InStr(mail, "boutique@solocal.com") = 0 Then
+                            If InStr(reader(0).ToString, "boutique@solocal.com") = 0 Then
                                 mail = reader(0).ToString
                             End If
                             Exit While
@@ -294,11 +294,13 @@ Partial Public Class Form1
 
         'maintenant update db (cmd)
         ConnectDatabase()
+        Err.Clear()
         If InStr(SqlStrin, "INSERT") > 0 Then
             With cmd
                 .CommandText = SqlStrin
                 .ExecuteNonQuery()
             End With
+            If Err.Number <> 0 Then error_rapport(Reflection.MethodBase.GetCurrentMethod().Name, (Err.Number & " : " & Err.Description))
         End If
         DisconnectDatabase()
         For Each key As KeyValuePair(Of String, Integer) In newdic

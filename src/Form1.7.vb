@@ -117,8 +117,9 @@ Partial Public Class Form1
                                 Dim commande As New MySqlCommand(SQL, conn)
                                 commande.Parameters.AddWithValue("@tel", tel1)
                                 If Len(ident) > 1 Then commande.Parameters.AddWithValue("@ident", ident)
-                                Dim dr As MySqlDataReader = commande.ExecuteReader
-                                If dr.HasRows Then
+                                Dim dr As MySqlDataReader = Nothing
+                                dr = commande.ExecuteReader
+                                If Not IsNothing(dr) AndAlso dr.HasRows Then
                                     While dr.Read = True
 
                                         If licence Then

@@ -105,8 +105,8 @@ ByVal e As ItemCheckedEventArgs) Handles lvdept.ItemChecked
             WB4.Document.GetElementById("ou").SetAttribute("value", "13")
             If trouveok = False Then
 
-                ' Exit For limits the click to the first button in Browser's document.
-                For Each Span As HtmlElement In Browser.Document.GetElementsByTagName("button")
+                ' Exit For limits the click to the first button in WB4's document.
+                For Each Span As HtmlElement In WB4.Document.GetElementsByTagName("button")
                     Span.InvokeMember("click")
                     Exit For
                 Next
@@ -117,7 +117,7 @@ ByVal e As ItemCheckedEventArgs) Handles lvdept.ItemChecked
 
 
         For Each Div As HtmlElement In WB4.Document.GetElementsByTagName("input")
-            If InStr(Div.GetAttribute("value"), "##") > 0 Then
+            If InStr(11, Div.GetAttribute("value"), "##") > 0 Then
                 pos2 = InStr(11, Div.GetAttribute("value"), "##")
 
                 For nbrub = 0 To sousrublist.Items.Count - 1

@@ -98,7 +98,7 @@ Partial Public Class bases
     Private Sub insertrows(ByVal camp As String, ByVal email As String)
         Dim connstring = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & AppPaths.mesdocs & "\campagnes_zenbeno.accdb;Persist Security Info=False;"
         Dim conn = New OleDbConnection(connstring)
-        Dim sql = "INSERT IGNORE INTO campagnes (campagne, email, ladate) VALUES (?, ?, ?)"
+        Dim sql = "INSERT INTO campagnes (campagne, email, ladate) VALUES (?, ?, ?)"
         Dim ladate = Now.ToString("dd/MM/yyyy")
         Try
 
@@ -254,8 +254,6 @@ Partial Public Class bases
         If InStr(email, ".png") Then
             email = ""
         End If
-
-        email = ""
 
         Err.Clear()
 

@@ -89,10 +89,11 @@ Partial Public Class bases
             End Select
         Next
 
+        debut = Now
         ConnectDatabase()
 
         While conn.State <> ConnectionState.Open
-            If DateDiff(DateInterval.Second, Now, debut) > 10 Then
+            If DateDiff(DateInterval.Second, debut, Now) > 10 Then
                 MsgBox("vérifiez votre connexion")
                 Cursor = Cursors.Default
                 Exit Sub
@@ -150,6 +151,7 @@ Partial Public Class bases
                 FBsite = ""
                 effectifs = ""
                 fburl = ""
+                siege = False
 
                 If ident.Length > 0 Then
 
@@ -160,7 +162,7 @@ Partial Public Class bases
                     Application.DoEvents()
                     Delay(5, "collecte_inverse_det 317")
 
-                    Dim hhh As String = ""
+                    Dim hhh As String = WB111.DocumentText
 
                     Dim contenu As String = ""
 

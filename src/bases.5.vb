@@ -111,15 +111,17 @@ Partial Public Class bases
 
             Next
             myStream.Close()
+            ' The completion message follows a full export only, and is shown only to licensed
+            ' users, because demo users already got the row-limit message.
+            If AppState.licence Then MsgBox("export terminé vers " & sdFile.FileName)
             Me.Cursor = Cursors.Default
 
         Catch ex As Exception
             MsgBox(ex.Message)
         Finally
-            ' The Finally block runs even after an error or an early Exit Sub. The completion
-            ' message is shown only to licensed users, because demo users already got the
-            ' row-limit message.
-            If AppState.licence Then MsgBox("export terminé vers " & sdFile.FileName)
+            ' The Finally block runs even after an error or an early Exit Sub: the file is closed
+            ' there too, so what was written is flushed and the file is not left locked.
+            If Not IsNothing(myStream) Then myStream.Close()
 
             Me.Cursor = Cursors.Default
         End Try
@@ -434,7 +436,12 @@ s:
                 GoTo s
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         Finally
+            ' After an error too, the progress display is hidden and the wait cursor restored.
+            Label8.Visible = False
+            ProgressBar1.Visible = False
+            fini()
         End Try
     End Sub
 
@@ -534,6 +541,7 @@ s:
             lblcompteur.Text = "1 / " & nombre_enr
 
             detectchamps()
+            MsgBox("Sélection importée de " & fd.FileName)
 
             If Not File.Exists(chemin & "\Schema.ini") And mesdocs <> chemin Then My.Computer.FileSystem.DeleteFile(chemin & "\Schema.ini")
 
@@ -543,9 +551,6 @@ s:
             MsgBox(ex.Message)
             Me.Cursor = Cursors.Default
         Finally
-            ' Runs even when the dialog was cancelled or the import failed, so the message appears
-            ' in those cases too.
-            MsgBox("Sélection importée de " & fd.FileName)
             Me.Cursor = Cursors.Default
         End Try
     End Sub

@@ -90,7 +90,7 @@ Partial Public Class bases
             fichier_txt.Fill(t)
             ContactGrid.DataSource = t
             Dim li As Integer
-            For li = 0 To (ContactGrid.Columns.Count - 1)
+            For li = (ContactGrid.Columns.Count - 1) To 0 Step -1
                 ' Columns whose header reads "NoName" are dropped from the grid only; the
                 ' DataTable keeps them.
                 If ContactGrid.Columns.Item(li).HeaderText.ToString = "NoName" Then ContactGrid.Columns.RemoveAt(li)

@@ -58,6 +58,7 @@ Module Capture
 
     Sub MotCle()
         Sql("DELETE FROM data2")
+        Sql("INSERT INTO telsmails (tel, email, ident) VALUES ('0556972002', 'boutique@solocal.com', '33100102')")
         F.txtrub.Text = "plombiers"
         Dept("33").Checked = True
         Cliquer(F.btnrech)
@@ -65,7 +66,9 @@ Module Capture
         Verifier(F.Browser.Url.Query.Contains("quoiqui=plombiers") AndAlso F.Browser.Url.Query.Contains("ou=33"), "formulaire du site rempli et envoyé : " & F.Browser.Url.ToString())
         Cliquer(F.btnrech)
         AttendreTable("capture Pages Jaunes terminée (VERSION D'ESSAI")
+        Sql("DELETE FROM telsmails WHERE email = 'boutique@solocal.com'")
         Dim lignes = Capture()
+        Egal("", lignes.First(Function(l) l.StartsWith("Martin Plomberie" & vbTab)).Split(vbTab(0))(7), "adresse boutique@solocal.com écartée")
         Verifier(lignes(0).StartsWith("Nom" & vbTab & "adresse" & vbTab & "cp" & vbTab & "ville" & vbTab & "tel"), "en-tête")
         Dim plomberie = lignes.First(Function(l) l.StartsWith("Plomberie Bordelaise" & vbTab))
         Egal("Plomberie Bordelaise|14 cours de l'Intendance|33000|Bordeaux|0556441201|0556441299|0612457801|plomberie.bordelaise@example.fr|https://www.pagesjaunes.fr/pros/33100101|Plombiers||33100101|",
@@ -82,13 +85,21 @@ Module Capture
     End Sub
 
     Sub DeuxDepartements()
-        F.txtrub.Text = "electriciens"
-        Dept("13").Checked = True
-        Dept("33").Checked = True
-        Cliquer(F.btnrech)
-        Egal("LANCER", F.btnrech.Text, "TROUVER sur le premier département")
-        Cliquer(F.btnrech)
-        AttendreTable("capture Pages Jaunes terminée")
+        ' data2 absente : l'échec de l'envoi groupé de chaque page est rapporté dans errors.
+        Sql("DELETE FROM errors WHERE proc = 'collectedata3'")
+        Sql("RENAME TABLE data2 TO data2_sauve")
+        Try
+            F.txtrub.Text = "electriciens"
+            Dept("13").Checked = True
+            Dept("33").Checked = True
+            Cliquer(F.btnrech)
+            Egal("LANCER", F.btnrech.Text, "TROUVER sur le premier département")
+            Cliquer(F.btnrech)
+            AttendreTable("capture Pages Jaunes terminée")
+        Finally
+            Sql("RENAME TABLE data2_sauve TO data2")
+        End Try
+        Verifier(CLng(Sql("SELECT COUNT(*) FROM errors WHERE proc = 'collectedata3' AND message LIKE '%data2%'")) > 0, "échec d'insertion dans data2 rapporté")
         Dim cps = Capture().Skip(1).Select(Function(l) l.Split(vbTab(0))(2).Substring(0, 2)).Distinct().OrderBy(Function(c) c)
         Egal("13,33", String.Join(",", cps), "les deux départements capturés l'un après l'autre")
         FermerTable()
@@ -148,6 +159,18 @@ Module Capture
     End Sub
 
     Sub Rubriques()
+        ' Table cat vide : le mode rubriques s'ouvre sur une liste vide et relâche suspend.
+        Sql("RENAME TABLE cat TO cat_sauve")
+        Sql("CREATE TABLE cat LIKE cat_sauve")
+        Try
+            Cliquer(F.btnmode)
+        Finally
+            Sql("DROP TABLE cat")
+            Sql("RENAME TABLE cat_sauve TO cat")
+        End Try
+        Egal("0 rubriques", F.sousrublist.Columns(0).Text, "liste vide")
+        Verifier(Not AppPaths.suspend, "suspend relâché")
+        Cliquer(F.btnmode)
         Cliquer(F.btnmode)
         Verifier(AppState.mode_rub, "mode rubriques")
         Dim libelles = F.sousrublist.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToList()
@@ -190,6 +213,19 @@ Module Capture
         Egal(2, personnes.Count, "les deux Dupont de 33000")
         Verifier(personnes.All(Function(l) l.StartsWith("Dupont") AndAlso l.Contains(vbTab & "33000" & vbTab)), "nom et code postal")
         Verifier(Not personnes.Any(Function(l) l.Contains("@")), "pas d'e-mail en clair en version d'essai")
+        FermerTable()
+
+        ' telsmails absente : la recherche d'e-mail échoue sans bloquer la capture.
+        Sql("RENAME TABLE telsmails TO telsmails_sauve")
+        Try
+            F.txtcp.Text = "33000"
+            F.NameTextBox.Text = "Dupont"
+            Cliquer(F.btnrech2)
+            AttendreTable("capture Pages Blances terminée")
+        Finally
+            Sql("RENAME TABLE telsmails_sauve TO telsmails")
+        End Try
+        Egal(2, Capture().Length - 1, "les deux Dupont écrits sans e-mail")
         FermerTable()
         F.NameTextBox.Text = ""
         F.txtcp.Text = ""

@@ -147,6 +147,9 @@ Module Table
         Egal(2, B.ContactGrid.Rows.Count, "fiches importées")
         Verifier(File.ReadAllText(Path.Combine(dossier, "Schema.ini")).Contains("[clients.csv]"), "Schema.ini écrit à côté")
         Verifier(Dialogues.Vu("Sélection importée de " & fichier), "message d'import")
+        B.Radiotel2.Checked = True
+        Cliquer(B.Btndoubl2)
+        Verifier(Not Application.UseWaitCursor, "fini() quand la table importée n'a pas de colonne tel")
     End Sub
 
     Sub Fermer()
