@@ -436,12 +436,13 @@ s:
                 GoTo s
             End If
         Catch ex As Exception
+            ' The passes end with fini() above; after an error the progress display is hidden
+            ' and the wait cursor restored here.
             MsgBox(ex.Message)
-        Finally
-            ' After an error too, the progress display is hidden and the wait cursor restored.
             Label8.Visible = False
             ProgressBar1.Visible = False
             fini()
+        Finally
         End Try
     End Sub
 

@@ -87,18 +87,15 @@ Module Capture
     Sub DeuxDepartements()
         ' data2 absente : l'échec de l'envoi groupé de chaque page est rapporté dans errors.
         Sql("DELETE FROM errors WHERE proc = 'collectedata3'")
-        Sql("RENAME TABLE data2 TO data2_sauve")
-        Try
-            F.txtrub.Text = "electriciens"
-            Dept("13").Checked = True
-            Dept("33").Checked = True
-            Cliquer(F.btnrech)
-            Egal("LANCER", F.btnrech.Text, "TROUVER sur le premier département")
-            Cliquer(F.btnrech)
-            AttendreTable("capture Pages Jaunes terminée")
-        Finally
-            Sql("RENAME TABLE data2_sauve TO data2")
-        End Try
+        SansTable("data2", Sub()
+                               F.txtrub.Text = "electriciens"
+                               Dept("13").Checked = True
+                               Dept("33").Checked = True
+                               Cliquer(F.btnrech)
+                               Egal("LANCER", F.btnrech.Text, "TROUVER sur le premier département")
+                               Cliquer(F.btnrech)
+                               AttendreTable("capture Pages Jaunes terminée")
+                           End Sub)
         Verifier(CLng(Sql("SELECT COUNT(*) FROM errors WHERE proc = 'collectedata3' AND message LIKE '%data2%'")) > 0, "échec d'insertion dans data2 rapporté")
         Dim cps = Capture().Skip(1).Select(Function(l) l.Split(vbTab(0))(2).Substring(0, 2)).Distinct().OrderBy(Function(c) c)
         Egal("13,33", String.Join(",", cps), "les deux départements capturés l'un après l'autre")
@@ -216,15 +213,12 @@ Module Capture
         FermerTable()
 
         ' telsmails absente : la recherche d'e-mail échoue sans bloquer la capture.
-        Sql("RENAME TABLE telsmails TO telsmails_sauve")
-        Try
-            F.txtcp.Text = "33000"
-            F.NameTextBox.Text = "Dupont"
-            Cliquer(F.btnrech2)
-            AttendreTable("capture Pages Blances terminée")
-        Finally
-            Sql("RENAME TABLE telsmails_sauve TO telsmails")
-        End Try
+        SansTable("telsmails", Sub()
+                                   F.txtcp.Text = "33000"
+                                   F.NameTextBox.Text = "Dupont"
+                                   Cliquer(F.btnrech2)
+                                   AttendreTable("capture Pages Blances terminée")
+                               End Sub)
         Egal(2, Capture().Length - 1, "les deux Dupont écrits sans e-mail")
         FermerTable()
         F.NameTextBox.Text = ""

@@ -97,6 +97,16 @@ Module Runner
         End Using
     End Function
 
+    ''' <summary>Fait tourner l'étape sans la table nommée, remise en place ensuite.</summary>
+    Sub SansTable(table As String, etape As Action)
+        Sql("RENAME TABLE " & table & " TO " & table & "_sauve")
+        Try
+            etape()
+        Finally
+            Sql("RENAME TABLE " & table & "_sauve TO " & table)
+        End Try
+    End Sub
+
     Function Donnees(fichier As String) As String
         Return Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "Zenbeno_data", fichier)
     End Function
