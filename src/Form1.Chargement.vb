@@ -254,8 +254,8 @@ Partial Public Class Form1
         Try
             Dim tw As New StreamWriter(AppPaths.mesdocs & "\collecte.txt", chkcumul.Checked, System.Text.Encoding.GetEncoding(1252))
             Dim tw2 As New StreamWriter(AppPaths.mesdocs & "\collecte.csv", chkcumul.Checked, System.Text.Encoding.GetEncoding(1252))
-            Dim info3 As System.IO.FileInfo = New System.IO.FileInfo(AppPaths.mesdocs & "\collecte.txt")
-            Dim taille As Long = info3.Length
+            Dim infofichier As System.IO.FileInfo = New System.IO.FileInfo(AppPaths.mesdocs & "\collecte.txt")
+            Dim taille As Long = infofichier.Length
             ' Both headers depend only on the .txt size. When not cumulating, the writers have
             ' already truncated the files, so the size is 0 and a header is written; when
             ' cumulating, a header goes only into a still-empty file.
@@ -382,12 +382,12 @@ Partial Public Class Form1
             If AppPaths.cible = "PJ" Then
                 AppState.totalresults = Me.Browser.Document.GetElementById("SEL-nbresultat").InnerText.ToString
                 Console.WriteLine(vbCrLf & "total: " & CStr(AppState.totalresults) & vbCrLf)
-                Dim pageE As String = Me.Browser.Document.GetElementById("SEL-compteur").InnerText.ToString
-                Dim parene() As String = Split(pageE, "/")
+                Dim pages As String = Me.Browser.Document.GetElementById("SEL-compteur").InnerText.ToString
+                Dim parties() As String = Split(pages, "/")
                 ' For a counter "Page 2 / 5", the split gives "Page 2 " and " 5", so pagencours =
                 ' 2 and pagestotales = 5 through implicit conversion, and suiv becomes True.
-                pagencours = Trim(Replace(parene(0), "Page", ""))
-                pagestotales = Trim(parene(1))
+                pagencours = Trim(Replace(parties(0), "Page", ""))
+                pagestotales = Trim(parties(1))
                 If AppPaths.loquace Then Console.WriteLine(pagencours & "/" & pagestotales & vbCrLf)
                 ' A single-page Yellow Pages result is collected right here with collectedata3.
                 If pagestotales = 1 Then
@@ -405,10 +405,10 @@ Partial Public Class Form1
             Else
                 AppState.totalresults = Me.Browser.Document.GetElementById("SEL-nbresultat").InnerText.ToString
                 Console.WriteLine(CStr(AppState.totalresults) & vbCrLf)
-                Dim pageE As String = Me.Browser.Document.GetElementById("SEL-compteur").InnerText.ToString
-                Dim parene() As String = Split(pageE, "/")
-                pagencours = Trim(Replace(parene(0), "Page", ""))
-                pagestotales = Trim(parene(1))
+                Dim pages As String = Me.Browser.Document.GetElementById("SEL-compteur").InnerText.ToString
+                Dim parties() As String = Split(pages, "/")
+                pagencours = Trim(Replace(parties(0), "Page", ""))
+                pagestotales = Trim(parties(1))
                 Console.WriteLine(pagencours & "/" & pagestotales & vbCrLf)
                 If pagencours = pagestotales Then
                     suiv = False

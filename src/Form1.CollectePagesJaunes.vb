@@ -46,7 +46,7 @@ Partial Public Class Form1
         Dim newdic As New Dictionary(Of String, Integer)
         Dim cmd As New MySqlCommand
         Dim sqlins As String = ""
-        SqlStrin = ""
+        SqlString = ""
         Dim pos1 As Integer = 0
         On Error Resume Next
         If File.Exists(mesdocs & "\cap.sql") Then
@@ -190,7 +190,7 @@ Partial Public Class Form1
                 If licence Or (Not licence And nbcapt < 21) Then
                     Dim writer As New StreamWriter(mesdocs & "\collecte.txt", True, System.Text.Encoding.GetEncoding(1252))
                     Dim writer2 As New StreamWriter(mesdocs & "\collecte.csv", True, System.Text.Encoding.GetEncoding(1252))
-                    Dim writer4 As New StreamWriter(mesdocs & "\cap.sql", True, System.Text.Encoding.GetEncoding(1252))
+                    Dim writersql As New StreamWriter(mesdocs & "\cap.sql", True, System.Text.Encoding.GetEncoding(1252))
                     If Val(cp) > 999 And titr.Length > 0 Then
                         For wbiii = 0 To xsp.Length - 1 ' insertion plusieurs categories
                             ' pour chaque categorie
@@ -200,8 +200,8 @@ Partial Public Class Form1
                                 If Not IsNothing(tmptel) Then
                                     sqlins = "INSERT INTO data2 (id, nom, adresse, cp, ville, tel, fax, mobile, mail, url, cat, date, ident) VALUES ('', '" & AppState.addslashes(titr) & "', '" & AppState.addslashes(adresse) & "', '" & cp & "', '" & AppState.addslashes(ville) & "', '" & tmptel & "', '" & fax & "', '" & mobile & "', '" & AppState.addslashes(mail) & "', '" & AppState.addslashes(urlpj) & "', '" & AppState.addslashes(xsp(wbiii)) & "', '" & ladate & "', '" & AppState.addslashes(ident) & "') "
                                     sqlins &= "ON DUPLICATE KEY UPDATE nom ='" & AppState.addslashes(titr) & "', adresse='" & AppState.addslashes(adresse) & "', cp='" & cp & "', ville='" & AppState.addslashes(ville) & "', fax='" & fax & "', mobile='" & mobile & "', mail='" & AppState.addslashes(mail) & "', url='" & AppState.addslashes(urlpj) & "', data2.date='" & ladate & "', ident='" & AppState.addslashes(ident) & "';"
-                                    SqlStrin &= sqlins
-                                    writer4.WriteLine(sqlins)
+                                    SqlString &= sqlins
+                                    writersql.WriteLine(sqlins)
                                 End If
                             Else
                                 writer.WriteLine(String.Concat(titr, vbTab, adresse, vbTab, cp, vbTab, ville, vbTab, tmptel, vbTab, fax, vbTab, mobile, vbTab, mail, vbTab, urlpj, vbTab, xsp(wbiii), vbTab, social_raiso, vbTab, ident, vbTab))
@@ -210,8 +210,8 @@ Partial Public Class Form1
                                     'si mail vide ?
                                     sqlins = "INSERT INTO data2 (id, nom, adresse, cp, ville, tel, fax, mobile, url, cat, date, ident) VALUES ('', '" & AppState.addslashes(titr) & "', '" & AppState.addslashes(adresse) & "', '" & cp & "', '" & AppState.addslashes(ville) & "', '" & tmptel & "', '" & fax & "', '" & mobile & "', '" & AppState.addslashes(urlpj) & "', '" & AppState.addslashes(xsp(wbiii)) & "', '" & ladate & "', '" & AppState.addslashes(ident) & "') "
                                     sqlins &= "ON DUPLICATE KEY UPDATE nom ='" & AppState.addslashes(titr) & "', adresse='" & AppState.addslashes(adresse) & "', cp='" & cp & "', ville='" & AppState.addslashes(ville) & "', fax='" & fax & "', mobile='" & mobile & "', url='" & AppState.addslashes(urlpj) & "', data2.date='" & ladate & "', ident='" & AppState.addslashes(ident) & "';"
-                                    SqlStrin &= sqlins
-                                    writer4.WriteLine(sqlins)
+                                    SqlString &= sqlins
+                                    writersql.WriteLine(sqlins)
                                 End If
                             End If
                         Next
@@ -220,7 +220,7 @@ Partial Public Class Form1
 
                     writer.Close()
                     writer2.Close()
-                    writer4.Close()
+                    writersql.Close()
                 Else
                     For wbi = 0 To lvdept.Items.Count - 1
                         lvdept.Items.Item(wbi).Checked = False
@@ -233,14 +233,14 @@ Partial Public Class Form1
                                     If Not IsNothing(tmptel) Then
                                         sqlins = "INSERT INTO data2 (id, nom, adresse, cp, ville, tel, fax, mobile, mail, url, cat, date, ident) VALUES ('', '" & AppState.addslashes(titr) & "', '" & AppState.addslashes(adresse) & "', '" & cp & "', '" & AppState.addslashes(ville) & "', '" & tmptel & "', '" & fax & "', '" & mobile & "', '" & AppState.addslashes(mail) & "', '" & AppState.addslashes(urlpj) & "', '" & AppState.addslashes(lacat(wbiv)) & "', '" & ladate & "', '" & AppState.addslashes(ident) & "') "
                                         sqlins &= "ON DUPLICATE KEY UPDATE nom ='" & AppState.addslashes(titr) & "', adresse='" & AppState.addslashes(adresse) & "', cp='" & cp & "', ville='" & AppState.addslashes(ville) & "', fax='" & fax & "', mobile='" & mobile & "', mail='" & AppState.addslashes(mail) & "', url='" & AppState.addslashes(urlpj) & "', data2.date='" & ladate & "', ident='" & AppState.addslashes(ident) & "';"
-                                        SqlStrin &= sqlins
+                                        SqlString &= sqlins
                                     End If
                                 Else
                                     If Not IsNothing(tmptel) Then
                                         'si mail vide ?
                                         sqlins = "INSERT INTO data2 (id, nom, adresse, cp, ville, tel, fax, mobile, url, cat, date, ident) VALUES ('', '" & AppState.addslashes(titr) & "', '" & AppState.addslashes(adresse) & "', '" & cp & "', '" & AppState.addslashes(ville) & "', '" & tmptel & "', '" & fax & "', '" & mobile & "', '" & AppState.addslashes(urlpj) & "', '" & AppState.addslashes(lacat(wbiv)) & "', '" & ladate & "', '" & AppState.addslashes(ident) & "') "
                                         sqlins &= "ON DUPLICATE KEY UPDATE nom ='" & AppState.addslashes(titr) & "', adresse='" & AppState.addslashes(adresse) & "', cp='" & cp & "', ville='" & AppState.addslashes(ville) & "', fax='" & fax & "', mobile='" & mobile & "', url='" & AppState.addslashes(urlpj) & "', data2.date='" & ladate & "', ident='" & AppState.addslashes(ident) & "';"
-                                        SqlStrin &= sqlins
+                                        SqlString &= sqlins
                                     End If
                                 End If
                             Next
@@ -251,7 +251,7 @@ Partial Public Class Form1
                                     If Not IsNothing(tmptel) Then
                                         sqlins = "INSERT INTO data2 (id, nom, adresse, cp, ville, tel, fax, mobile, mail, url, cat, date, ident) VALUES ('', '" & AppState.addslashes(titr) & "', '" & AppState.addslashes(adresse) & "', '" & cp & "', '" & AppState.addslashes(ville) & "', '" & tmptel & "', '" & fax & "', '" & mobile & "', '" & AppState.addslashes(mail) & "', '" & AppState.addslashes(urlpj) & "', '" & AppState.addslashes(xsp(wbiv)) & "', '" & ladate & "', '" & AppState.addslashes(ident) & "') "
                                         sqlins &= "ON DUPLICATE KEY UPDATE nom ='" & AppState.addslashes(titr) & "', adresse='" & AppState.addslashes(adresse) & "', cp='" & cp & "', ville='" & AppState.addslashes(ville) & "', fax='" & fax & "', mobile='" & mobile & "', mail='" & AppState.addslashes(mail) & "', url='" & AppState.addslashes(urlpj) & "', data2.date='" & ladate & "', ident='" & AppState.addslashes(ident) & "';"
-                                        SqlStrin &= sqlins
+                                        SqlString &= sqlins
                                     End If
                                 Else
                                     If loquace Then Console.WriteLine(cat & " 23 ")
@@ -259,7 +259,7 @@ Partial Public Class Form1
                                         'si mail vide ?
                                         sqlins = "INSERT INTO data2 (id, nom, adresse, cp, ville, tel, fax, mobile, url, cat, date, ident) VALUES ('', '" & AppState.addslashes(titr) & "', '" & AppState.addslashes(adresse) & "', '" & cp & "', '" & AppState.addslashes(ville) & "', '" & tmptel & "', '" & fax & "', '" & mobile & "', '" & AppState.addslashes(urlpj) & "', '" & AppState.addslashes(xsp(wbiv)) & "', '" & ladate & "', '" & AppState.addslashes(ident) & "') "
                                         sqlins &= "ON DUPLICATE KEY UPDATE nom ='" & AppState.addslashes(titr) & "', adresse='" & AppState.addslashes(adresse) & "', cp='" & cp & "', ville='" & AppState.addslashes(ville) & "', fax='" & fax & "', mobile='" & mobile & "', url='" & AppState.addslashes(urlpj) & "', data2.date='" & ladate & "', ident='" & AppState.addslashes(ident) & "';"
-                                        SqlStrin &= sqlins
+                                        SqlString &= sqlins
                                     End If
                                 End If
                             Next
@@ -295,9 +295,9 @@ Partial Public Class Form1
         'maintenant update db (cmd)
         ConnectDatabase()
         Err.Clear()
-        If InStr(SqlStrin, "INSERT") > 0 Then
+        If InStr(SqlString, "INSERT") > 0 Then
             With cmd
-                .CommandText = SqlStrin
+                .CommandText = SqlString
                 .ExecuteNonQuery()
             End With
             If Err.Number <> 0 Then error_rapport(Reflection.MethodBase.GetCurrentMethod().Name, (Err.Number & " : " & Err.Description))
@@ -307,7 +307,7 @@ Partial Public Class Form1
             If loquace Then Console.WriteLine(key.Key & "  -  " & key.Value)
         Next
         recherche = ""
-        SqlStrin = ""
+        SqlString = ""
         DeleteCookies()
         lblencours.Text = ""
         verifresults()

@@ -34,7 +34,7 @@ Partial Public Class Form1
         Dim objCommand2 As New MySql.Data.MySqlClient.MySqlCommand
         Dim qrySQL As String = ""
 
-        SqlStrin = ""
+        SqlString = ""
         Dim SQL As String = ""
 
         On Error Resume Next
@@ -250,7 +250,7 @@ Partial Public Class Form1
             End If
         Next
         SQL = ""
-        SqlStrin = ""
+        SqlString = ""
         DeleteCookies()
 
         verifresults()
@@ -614,14 +614,14 @@ Partial Public Class Form1
     End Sub
 
     Private Sub nettoie_rub()
-        Dim taget As Integer
-        For taget = 0 To sousrublist.Items.Count - 1
-            If sousrublist.Items(taget).Checked = False Then
+        Dim premiernoncoche As Integer
+        For premiernoncoche = 0 To sousrublist.Items.Count - 1
+            If sousrublist.Items(premiernoncoche).Checked = False Then
                 Exit For
             End If
         Next
 
-        For iter As Integer = taget To sousrublist.Items.Count - 1
+        For iter As Integer = premiernoncoche To sousrublist.Items.Count - 1
 
             sousrublist.Items(iter).Checked = False
 

@@ -21,7 +21,7 @@ Partial Public Class Form1
         Dim collectIonBalise = Me.Browser.Document.GetElementsByTagName("button")
         ' The anchors are collected before any click, so the next-page and submit links can be
         ' searched for later.
-        Dim collectIonAncre = Me.Browser.Document.GetElementsByTagName("A") 'recensement des balises 'A'
+        Dim collectionAncre = Me.Browser.Document.GetElementsByTagName("A") 'recensement des balises 'A'
         Dim subrub, subrubtxt As String : subrub = ""
 
         ' Without mode_rub, ids are read from label titles. With mode_rub, the matching inputs are
@@ -92,7 +92,7 @@ Partial Public Class Form1
             End If
             ' If no pagination-next link exists, the loop ends and the method returns having done
             ' nothing.
-            For Each elt As HtmlElement In collectIonAncre
+            For Each elt As HtmlElement In collectionAncre
                 If (elt.Id = "pagination-next") Then  ' on clique sur le bon element de pagination
                     elt.InvokeMember("click")    'on clique
                     Exit Sub
@@ -104,7 +104,7 @@ Partial Public Class Form1
             If Not AppState.mode_rub Then
                 Delayrub(2)
             Else
-                For Each elt As HtmlElement In collectIonAncre
+                For Each elt As HtmlElement In collectionAncre
                     ' The first anchor whose class contains validerQuoi is clicked, and the search
                     ' stops there.
                     If InStr(1, elt.GetAttribute("classname").ToString, "validerQuoi") <> 0 Then  ' txt affichés 'Enregistrer' et 'Enregistrer et faire une autre saisie'

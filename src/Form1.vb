@@ -51,7 +51,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' Starts empty rather than Nothing, so string work on it is valid before anything assigns it.
     ''' </summary>
-    Dim SqlStrin As String = ""
+    Dim SqlString As String = ""
     Dim versionlog As String = ""
     Dim pause As Boolean
     Dim rubs() As String

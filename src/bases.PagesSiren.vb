@@ -162,18 +162,18 @@ Partial Public Class bases
                     Application.DoEvents()
                     Delay(5, "collecte_inverse_det 317")
 
-                    Dim hhh As String = WB111.DocumentText
+                    Dim codehtml As String = WB111.DocumentText
 
                     Dim contenu As String = ""
 
                     Dim capt_fb As String = ""
                     Dim site0 As String = ""
 
-                    capt_fb = Regex.Match(hhh, msk_url, RegexOptions.RightToLeft).ToString
+                    capt_fb = Regex.Match(codehtml, msk_url, RegexOptions.RightToLeft).ToString
 
                     If capt_fb.Length > 0 Then
 
-                        For Each match As Match In Regex.Matches(hhh, msk_url)
+                        For Each match As Match In Regex.Matches(codehtml, msk_url)
 
                             If InStr(match.Value, "twitter") Or InStr(match.Value, "facebook") Or InStr(match.Value, "instagram") Then
                                 FBsite = match.Value
@@ -202,7 +202,7 @@ Partial Public Class bases
 
                     End If
 
-                    siret = Regex.Match(hhh, msk_siret, RegexOptions.RightToLeft).ToString
+                    siret = Regex.Match(codehtml, msk_siret, RegexOptions.RightToLeft).ToString
                     If siret.Length > 0 Then
                         siret = Replace(siret, "valeur" & Chr(34) & ">", "")
                         ContactGrid.Rows(i).Cells(col_siren).Value = siret
@@ -211,7 +211,7 @@ Partial Public Class bases
                         End If
                     End If
 
-                    ape = Regex.Match(hhh, msk_ape, RegexOptions.RightToLeft).ToString
+                    ape = Regex.Match(codehtml, msk_ape, RegexOptions.RightToLeft).ToString
                     If ape.Length > 0 Then
                         ape = Replace(ape, "valeur" & Chr(34) & ">", "")
                         ContactGrid.Rows(i).Cells(col_naf).Value = ape
@@ -220,7 +220,7 @@ Partial Public Class bases
                         End If
                     End If
 
-                    effectifs = Regex.Match(hhh, msk_salaries, RegexOptions.RightToLeft).ToString
+                    effectifs = Regex.Match(codehtml, msk_salaries, RegexOptions.RightToLeft).ToString
                     If effectifs.Length > 0 Then
                         effectifs = Replace(effectifs, "valeur" & Chr(34) & ">", "")
                         ContactGrid.Rows(i).Cells(col_effectifs).Value = effectifs
@@ -229,7 +229,7 @@ Partial Public Class bases
                         End If
                     End If
 
-                    forme = Regex.Match(hhh, msk_forme, RegexOptions.RightToLeft).ToString
+                    forme = Regex.Match(codehtml, msk_forme, RegexOptions.RightToLeft).ToString
                     If forme.Length > 0 Then
                         forme = Replace(forme, "<strong>Forme juridique</strong>", "")
                         forme = Replace(forme, "<span class=", "")
@@ -252,7 +252,7 @@ Partial Public Class bases
                         End If
                     End If
 
-                    creation = Regex.Match(hhh, msk_creation, RegexOptions.RightToLeft).ToString
+                    creation = Regex.Match(codehtml, msk_creation, RegexOptions.RightToLeft).ToString
                     If creation.Length > 0 Then
                         creation = Replace(creation, "date_creation_entreprise=", "")
                         ContactGrid.Rows(i).Cells(col_creation).Value = creation
@@ -261,7 +261,7 @@ Partial Public Class bases
                         End If
                     End If
 
-                    capital = Regex.Match(hhh, msk_capital, RegexOptions.RightToLeft).ToString
+                    capital = Regex.Match(codehtml, msk_capital, RegexOptions.RightToLeft).ToString
                     If capital.Length > 0 Then
                         capital = Replace(capital, "<strong>Capital social</strong>", "")
                         capital = Replace(capital, "<span class=", "")
@@ -279,7 +279,7 @@ Partial Public Class bases
                     End If
 
                     Dim def_siege As String = "(<strong>Typologie de l&#039;établissement<\/strong>)(\s+)(<\/span>)(\s+)(<span class=" & Chr(34) & "valeur" & Chr(34) & ">)(Siège)(<\/span>)"
-                    Dim siege0 As String = Regex.Match(hhh, def_siege, RegexOptions.RightToLeft).ToString
+                    Dim siege0 As String = Regex.Match(codehtml, def_siege, RegexOptions.RightToLeft).ToString
                     If siege0.Length > 0 Then
                         If InStr(siege0, "iège") Then
                             siege = True
@@ -289,7 +289,7 @@ Partial Public Class bases
                         ContactGrid.Rows(i).Cells(col_siege).Value = siege
                     End If
 
-                    dirigeants = Regex.Match(hhh, msk_dirigeants, RegexOptions.RightToLeft).ToString
+                    dirigeants = Regex.Match(codehtml, msk_dirigeants, RegexOptions.RightToLeft).ToString
                     If dirigeants.Length > 0 Then
                         dirigeants = Replace(dirigeants, "<strong>Principaux dirigeants</strong>", "")
                         dirigeants = Replace(dirigeants, "</span>", "")
@@ -321,7 +321,7 @@ Partial Public Class bases
                         End If
                     End If
 
-                    ca = Regex.Match(hhh, msk_caht, RegexOptions.RightToLeft).ToString
+                    ca = Regex.Match(codehtml, msk_caht, RegexOptions.RightToLeft).ToString
                     If ca.Length > 0 Then
                         ca = Replace(ca, "<strong>Chiffre d&#039;affaires (CA)</strong>", "")
                         ca = Replace(ca, "<span class=", "")
@@ -338,7 +338,7 @@ Partial Public Class bases
                         End If
                     End If
 
-                    ebe = Regex.Match(hhh, msk_ebe, RegexOptions.RightToLeft).ToString
+                    ebe = Regex.Match(codehtml, msk_ebe, RegexOptions.RightToLeft).ToString
                     If ebe.Length > 0 Then
                         ebe = Replace(ebe, "<strong>Excédent brut d&#039;exploitation (EBE)</strong>", "")
                         ebe = Replace(ebe, "<span class=", "")
@@ -355,7 +355,7 @@ Partial Public Class bases
                         End If
                     End If
 
-                    resultat = Regex.Match(hhh, msk_resultat, RegexOptions.RightToLeft).ToString
+                    resultat = Regex.Match(codehtml, msk_resultat, RegexOptions.RightToLeft).ToString
                     If resultat.Length > 0 Then
                         resultat = Replace(resultat, "<strong>Résultat net</strong>", "")
                         resultat = Replace(resultat, "<span class=", "")

@@ -260,8 +260,8 @@ Partial Public Class bases
 
     End Sub
     Private Function getpath(ByVal url As String)
-        Dim rgth = InStrRev(url, "/")
-        Dim path = Mid(url, 1, rgth)
+        Dim dernierslash = InStrRev(url, "/")
+        Dim path = Mid(url, 1, dernierslash)
         If path = "http://" Then path = url
         Return path
 
