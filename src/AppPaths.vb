@@ -248,7 +248,7 @@ Module AppPaths
             'Structure nécéssaire à la récupération de la sortie
             Dim rep_stream As IO.Stream = rep.GetResponseStream
             Dim rep_reader As New IO.StreamReader(rep_stream)
-            Dim rep_txt As String = rep_reader.ReadToEnd().ToString()
+            Dim rep_txt As String = rep_reader.ReadToEnd()
 
             Dim debutpos As Integer = InStr(rep_txt, "rhs_block")
             ' InStr returns positions starting at 1 and 0 when the text is missing, so the length

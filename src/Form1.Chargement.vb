@@ -22,8 +22,7 @@ Partial Public Class Form1
     Private Sub capt_sousrub()  ' capture des sous rubriques
         Dim j As Integer
         Dim htmlcolor As String
-        Dim nbr, positionfin As Integer
-        Dim titre3 As String = ""
+        Dim nbr As Integer
         If sousrublist.Items.Count = 0 Then
             htmlcolor = ""
             nbr = 0
@@ -381,7 +380,7 @@ Partial Public Class Form1
         Try
             If AppPaths.cible = "PJ" Then
                 AppState.totalresults = Me.Browser.Document.GetElementById("SEL-nbresultat").InnerText.ToString
-                Console.WriteLine(vbCrLf & "total: " & CStr(AppState.totalresults) & vbCrLf)
+                Console.WriteLine(vbCrLf & "total: " & AppState.totalresults & vbCrLf)
                 Dim pages As String = Me.Browser.Document.GetElementById("SEL-compteur").InnerText.ToString
                 Dim parties() As String = Split(pages, "/")
                 ' For a counter "Page 2 / 5", the split gives "Page 2 " and " 5", so pagencours =
@@ -404,7 +403,7 @@ Partial Public Class Form1
                 End If
             Else
                 AppState.totalresults = Me.Browser.Document.GetElementById("SEL-nbresultat").InnerText.ToString
-                Console.WriteLine(CStr(AppState.totalresults) & vbCrLf)
+                Console.WriteLine(AppState.totalresults & vbCrLf)
                 Dim pages As String = Me.Browser.Document.GetElementById("SEL-compteur").InnerText.ToString
                 Dim parties() As String = Split(pages, "/")
                 pagencours = Trim(Replace(parties(0), "Page", ""))
@@ -563,7 +562,6 @@ Partial Public Class Form1
     ''' </summary>
     Private Function leve_ambig()
         Dim sorte As Boolean
-        Dim sugs As String = ""
         For i = 0 To Browser.Document.Links.Count - 1
             If InStr(Browser.Document.Links(i).OuterHtml, "pfLeverAmbiguite.jsf") Then
                 sorte = True

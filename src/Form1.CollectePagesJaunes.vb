@@ -19,7 +19,6 @@ Partial Public Class Form1
         Dim myAdd As Boolean
         Dim i As Integer = 0
         Dim wbi As Integer = 0
-        Dim wbii As Integer = 0
 
         Dim ident As String = ""
         Dim titr As String = ""

@@ -44,7 +44,6 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub Timer1_Tick(sender As System.Object, e As System.EventArgs)
         If arret = True Then Timer1.Enabled = False : Exit Sub
-        Dim spans = Browser.Document.GetElementsByTagName("SPAN")
 
         Timer1.Enabled = False
 
@@ -97,7 +96,6 @@ ByVal e As ItemCheckedEventArgs) Handles lvdept.ItemChecked
     ''' </summary>
     Private Sub WB4_DocumentCompleted(ByVal sender As Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs)
         Dim nbrub, pos2 As Integer
-        Dim motrubriq = Split(txtrub2.Text, " ")
         If txtrub2.Text.Length > 0 Then
             WB4.Document.GetElementById("quoiqui").SetAttribute("classname", "")
             WB4.Document.GetElementById("quoiqui").SetAttribute("value", txtrub2.Text)

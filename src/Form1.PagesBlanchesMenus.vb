@@ -7,7 +7,6 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     Private Sub collectedatapb()
-        Dim idclient As Integer = 0
         Dim compterapp As Integer = 0
         Dim iter As Integer = 0
         Dim ident As String = ""
@@ -31,7 +30,6 @@ Partial Public Class Form1
         Dim coll_adresse As HtmlElementCollection = Browser.Document.GetElementsByTagName("LI")
         Dim motif_adresse As String = ""
         Dim motif_adresse2 As String = ""
-        Dim objCommand2 As New MySql.Data.MySqlClient.MySqlCommand
         Dim qrySQL As String = ""
 
         SqlString = ""
@@ -539,8 +537,6 @@ Partial Public Class Form1
 
         Dim timToStop As Date
 
-        timToStop = Now
-        timToStop.AddSeconds((1 / 86400))
         timToStop = Now
         timToStop = timToStop.AddSeconds((1 / 86400))
         timToStop = timToStop.AddSeconds(dblSecs)

@@ -18,7 +18,6 @@ Partial Public Class Form1
         lecompte = 0
 
         Dim i, j As Integer
-        Dim collectIonBalise = Me.Browser.Document.GetElementsByTagName("button")
         ' The anchors are collected before any click, so the next-page and submit links can be
         ' searched for later.
         Dim collectionAncre = Me.Browser.Document.GetElementsByTagName("A") 'recensement des balises 'A'

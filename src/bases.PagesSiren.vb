@@ -33,7 +33,6 @@ Partial Public Class bases
         Dim fburl As String = ""
         Dim FBsite As String = ""
         Dim siege As Boolean
-        Dim col_fb As Integer = 0
         Dim tel As String = ""
         Dim col_tel As Integer
         Dim col_ident As Integer
@@ -163,8 +162,6 @@ Partial Public Class bases
                     Delay(5, "collecte_inverse_det 317")
 
                     Dim codehtml As String = WB111.DocumentText
-
-                    Dim contenu As String = ""
 
                     Dim capt_fb As String = ""
                     Dim site0 As String = ""

@@ -205,7 +205,7 @@ Partial Public Class bases
     End Sub
 
     ''' <summary>
-    ''' Loads the page in WebBrowser1, waits through functions.Delaycompleted2, then queues each
+    ''' Loads the page in WebBrowser1, waits through functions.Delaycompleted, then queues each
     ''' link whose href passes the filters. On Error Resume Next makes any failing statement, such
     ''' as a missing document, continue with the next one.
     ''' </summary>
@@ -215,7 +215,7 @@ Partial Public Class bases
 
         On Error Resume Next
         WebBrowser1.Navigate(page)
-        functions.Delaycompleted2(WebBrowser1, 2)
+        functions.Delaycompleted(WebBrowser1, 2)
 
 
         For i = 0 To WebBrowser1.Document.Links.Count - 1

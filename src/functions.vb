@@ -30,10 +30,6 @@ Module functions
         Loop While Now <= fin
     End Sub
 
-    Public Sub Delaycompleted2(ByVal navigateur As WebBrowser, ByVal secondes As Double)
-        Delaycompleted(navigateur, secondes)
-    End Sub
-
     ''' <summary>
     ''' Attend secondes secondes en traitant les messages ; origine sert à la trace console.
     ''' </summary>
