@@ -188,7 +188,7 @@ ByVal e As ItemCheckedEventArgs) Handles lvdept.ItemChecked
 
             For ij As Integer = 0 To sousrublist.CheckedItems.Count - 1
 
-                libsouscat = libsouscat & sousrublist.CheckedItems.Item(ij).Text & Chr(13) + Chr(10)
+                libsouscat = libsouscat & sousrublist.CheckedItems.Item(ij).Text & vbCrLf
 
             Next
 

@@ -53,7 +53,7 @@ Partial Public Class Form1
 
                     If (elem_url.GetAttribute("tagname") = "H3") Then
                         nom = elem_url.InnerText
-                        nom = Replace(nom, Chr(13), "")
+                        nom = Replace(nom, vbCr, "")
                         nom = Replace(nom, "  ", "")
                         nom = Trim(nom)
                         If loquace = True Then
@@ -196,14 +196,14 @@ Partial Public Class Form1
                     If Val(cdv) > 999 Then
 
                         If InStr(mail, "@") Then
-                            sw_total.WriteLine(nom & Chr(9) & adr & Chr(9) & cdv & Chr(9) & adr3 & Chr(9) & tel1 & Chr(9) & fax & Chr(9) & tel2 & Chr(9) & mail & Chr(9) & url & Chr(9) & dernier & Chr(9) & comment & Chr(9))
+                            sw_total.WriteLine(nom & vbTab & adr & vbTab & cdv & vbTab & adr3 & vbTab & tel1 & vbTab & fax & vbTab & tel2 & vbTab & mail & vbTab & url & vbTab & dernier & vbTab & comment & vbTab)
 
                             sw_totalcsv.WriteLine(nom & ";" & adr & ";" & cdv & ";" & adr3 & ";" & tel1 & ";" & fax & ";" & tel2 & ";" & mail & ";" & url & ";" & dernier & ";" & comment & ";")
                             sw_total.Close()
                             sw_totalcsv.Close()
                         Else
 
-                            sw_total.WriteLine(nom & Chr(9) & adr & Chr(9) & cdv & Chr(9) & adr3 & Chr(9) & tel1 & Chr(9) & fax & Chr(9) & tel2 & Chr(9) & mail & Chr(9) & url & Chr(9) & dernier & Chr(9) & comment & Chr(9))
+                            sw_total.WriteLine(nom & vbTab & adr & vbTab & cdv & vbTab & adr3 & vbTab & tel1 & vbTab & fax & vbTab & tel2 & vbTab & mail & vbTab & url & vbTab & dernier & vbTab & comment & vbTab)
 
                             sw_totalcsv.WriteLine(nom & ";" & adr & ";" & cdv & ";" & adr3 & ";" & tel1 & ";" & fax & ";" & tel2 & ";" & mail & ";" & url & ";" & dernier & ";" & comment & ";")
                             sw_total.Close()
@@ -289,7 +289,7 @@ Partial Public Class Form1
             ligne = Reader.ReadLine()
             While ligne IsNot Nothing
 
-                Writer.WriteLine(Replace(ligne, Chr(9), ";"))
+                Writer.WriteLine(Replace(ligne, vbTab, ";"))
                 ligne = Reader.ReadLine()
 
             End While
@@ -722,7 +722,7 @@ Partial Public Class Form1
 
 
 
-        sw_totalcsv.WriteLine("Nom" & Chr(9) & "adresse" & Chr(9) & "cp" & Chr(9) & "ville" & Chr(9) & "tel" & Chr(9) & "fax" & Chr(9) & "mobile" & Chr(9) & "mail" & Chr(9) & "siteweb" & Chr(9) & "activ" & Chr(9) & "comment" & Chr(9))
+        sw_totalcsv.WriteLine("Nom" & vbTab & "adresse" & vbTab & "cp" & vbTab & "ville" & vbTab & "tel" & vbTab & "fax" & vbTab & "mobile" & vbTab & "mail" & vbTab & "siteweb" & vbTab & "activ" & vbTab & "comment" & vbTab)
         sw_commute.WriteLine("Nom" & ";" & "adresse" & ";" & "cp" & ";" & "ville" & ";" & "tel" & ";" & "fax" & ";" & "mobile" & ";" & "mail" & ";" & "siteweb" & ";" & "activ" & ";" & "comment" & ";")
 
 
